@@ -57,12 +57,14 @@ class XmlMergeDemo
 
         // Add first document.
         XmlTextReader reader = new XmlTextReader("product.xml");
-        // WriteNode on an unpositioned reader copies the whole file, including its XML
-        // declaration, as content under Container.
+        // MoveToContent skips the XML declaration, so WriteNode copies only the document
+        // element and its subtree under Container.
+        reader.MoveToContent();
         writer.WriteNode(reader, true);
 
         // Add second document.
         reader = new XmlTextReader("material.xml");
+        reader.MoveToContent();
         writer.WriteNode(reader, true);
 
         // Closes Container; omitting it leaves the merged document unterminated.
