@@ -69,16 +69,15 @@ Public Class FrmMainTests
 
     <Fact>
     Public Sub OpenFileShowsThePathAndClearsTheList_CancelKeepsThem()
-        Dim dll As String = TestDll
         Using f As New frmMain()
             f.txtClassesGenerated.Text = "Old"
-            Choose(f, dll)
-            Assert.Equal(dll, f.lblFileName.Text)
+            Choose(f, TestDll)
+            Assert.Equal(TestDll, f.lblFileName.Text)
             Assert.Equal("", f.txtClassesGenerated.Text)
 
             f.txtClassesGenerated.Text = "Old"
             Choose(f, Nothing)
-            Assert.Equal(dll, f.lblFileName.Text)
+            Assert.Equal(TestDll, f.lblFileName.Text)
             Assert.Equal("Old", f.txtClassesGenerated.Text)
         End Using
     End Sub

@@ -77,8 +77,8 @@ public class ProgramTests
         CustomContext context = new CustomContext(new NameTable());
         Assert.Equal(string.Empty, context.LookupNamespace("unknown"));
 
-        Assert.Equal(0, new CustomXsltFunction(0, 0, System.Xml.XPath.XPathResultType.Number, null, "CustomFunction").Invoke(context, new object[0], null));
-        Assert.Equal(0, new CustomXsltFunction(0, 0, System.Xml.XPath.XPathResultType.Number, null, "CustomFunction2").Invoke(context, new object[] { "x" }, null));
-        Assert.Null(new CustomXsltFunction(0, 0, System.Xml.XPath.XPathResultType.Number, null, "Other").Invoke(context, new object[0], null));
+        Assert.Equal(0, context.ResolveFunction("", "CustomFunction", null).Invoke(context, new object[0], null));
+        Assert.Equal(0, context.ResolveFunction("", "CustomFunction2", null).Invoke(context, new object[] { "x" }, null));
+        Assert.Null(context.ResolveFunction("", "Other", null).Invoke(context, new object[0], null));
     }
 }
