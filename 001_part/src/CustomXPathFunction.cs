@@ -176,7 +176,7 @@ class CustomContext : System.Xml.Xsl.XsltContext
     public override IXsltContextFunction ResolveFunction(string prefix, string name, XPathResultType[] ArgTypes)
     {
         Console.WriteLine("ResolveFunction called");
-        CustomXsltFunction func = new CustomXsltFunction(0, 0, XPathResultType.Number, null, name);
+        CustomXsltFunction func = new CustomXsltFunction(0, 1, XPathResultType.Number, null, name);
         return func;
     }
 

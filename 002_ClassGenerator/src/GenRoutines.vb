@@ -76,13 +76,13 @@ Module GenRoutines
             ' are not forwarded.
             For Each Method In t.GetMethods(BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly Or BindingFlags.InvokeMethod)
                 ' Buffers are reset per method. The test below wraps only methods whose
-                ' Attributes equal exactly Public, so any extra flag, such as SpecialName on
-                ' property accessors or Virtual, excludes the method.
+                ' Attributes, HideBySig aside, equal exactly Public, so any other flag, such as
+                ' SpecialName on property accessors or Virtual, excludes the method.
                 TODOStringMethod = ""
                 TODOStringProperty = ""
 
                 ' Is Function?
-                If Method.Attributes = MethodAttributes.Public Then
+                If (Method.Attributes And Not MethodAttributes.HideBySig) = MethodAttributes.Public Then
                     ' Return a return value if this has return value value.
                     If Method.ReturnType.ToString = "System.Void" Then MethodReturn = False Else MethodReturn = True
                     '   this is a function
@@ -153,7 +153,7 @@ Module GenRoutines
                     End If
 
                     TODOStringMethod &= Level1 & "Catch Exc as Exception" & vbCrLf
-                    TODOStringMethod &= Level2 & "Throw New Exception(""Error in "", Exc.InnerException)" & vbCrLf
+                    TODOStringMethod &= Level2 & "Throw New Exception(""Error in "", Exc)" & vbCrLf
                     TODOStringMethod &= Level1 & "End Try" & vbCrLf & vbCrLf
                     If MethodReturn Then TODOStringMethod &= Level1 & "Return localReturn" & vbCrLf
                     TODOStringProperty = TODOStringMethod & vbCrLf
@@ -172,6 +172,7 @@ Module GenRoutines
             ' truncated.
             CodeFileATS.Close()
         Catch ex As Exception
+            CodeFileATS.Close()
             ' Only the message is passed on; the form shows it in the status bar.
             Throw New Exception([ex].Message)
         End Try

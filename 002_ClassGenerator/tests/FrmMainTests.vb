@@ -4,13 +4,17 @@ Imports System.Windows.Forms
 Imports ClassGenerator
 Imports Xunit
 
-' A component for GenerateClassCode: only Add and Reset are plain Public instance methods.
+' A component for GenerateClassCode: only Add, Reset and Negate (HideBySig, as C# marks every
+' method) are plain Public instance methods.
 Public Class Calculator
     Public Function Add(ByVal a As Integer, ByVal b As Integer) As Integer
         Return a + b
     End Function
     Public Sub Reset()
     End Sub
+    Public Overloads Function Negate(ByVal a As Integer) As Integer
+        Return -a
+    End Function
     Public Overridable Function Twice(ByVal a As Integer) As Integer
         Return 2 * a
     End Function
@@ -128,6 +132,8 @@ Public Class FrmMainTests
         Assert.Contains("Return localReturn", code)
         Assert.Contains("Sub Reset()", code)
         Assert.Contains("oCalculator.Reset()", code)
+        Assert.Contains("localReturn = oCalculator.Negate(a)", code)
+        Assert.Contains("Throw New Exception(""Error in "", Exc)", code)
         Assert.DoesNotContain("Twice", code)
         Assert.DoesNotContain("Zero", code)
         Assert.DoesNotContain("Memory", code)

@@ -61,11 +61,13 @@ class XmlMergeDemo
         // element and its subtree under Container.
         reader.MoveToContent();
         writer.WriteNode(reader, true);
+        reader.Close();
 
         // Add second document.
         reader = new XmlTextReader("material.xml");
         reader.MoveToContent();
         writer.WriteNode(reader, true);
+        reader.Close();
 
         // Closes Container; omitting it leaves the merged document unterminated.
         writer.WriteEndElement();
