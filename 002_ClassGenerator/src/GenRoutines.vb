@@ -1,7 +1,6 @@
 Imports System.CodeDom.Compiler
 Imports System.CodeDom
 Imports Microsoft.VisualBasic
-Imports Microsoft.VisualBasic.CompilerServices
 Imports System.Reflection
 Imports System.IO
 
@@ -20,14 +19,13 @@ Module GenRoutines
         '  invocation of the proxy class.
 
         Dim cuCompileUnit As New CodeCompileUnit()
-        Dim nsCodeNamespace As New CodeNamespace([t].Namespace & "Client")
+        Dim nsCodeNamespace As New CodeNamespace(t.Namespace & "Client")
 
         Dim MethodReturn As Boolean
 
         Dim ctCodeType As New CodeTypeDeclaration(t.Name & "Client")
-        Dim cstrBehaviourHelper As CodeConstructor = New CodeConstructor()
-        Dim TODOStringMethod As String
-        Dim TODOStringProperty As String
+        Dim cstrConstructor As CodeConstructor = New CodeConstructor()
+        Dim strMethodBody As String
         ' Dim line placed first in every generated method, so each call creates its own
         ' component instance. The type name is AssemblyQualifiedName cut before its first
         ' comma: "Shapes.Circle, Shapes, ..." becomes "Shapes.Circle".
@@ -50,7 +48,7 @@ Module GenRoutines
 
         'setup the Dim statement
         '   Format is Dim o{Objectname} as New {Objectname}
-        strInstantiationSection &= Level1 & "Dim " & ObjectVariableName & " as New " & Left(t.AssemblyQualifiedName.ToString, InStr(t.AssemblyQualifiedName.ToString, ",") - 1) & "()" & vbCrLf
+        strInstantiationSection &= Level1 & "Dim " & ObjectVariableName & " as New " & Left(t.AssemblyQualifiedName, InStr(t.AssemblyQualifiedName, ",") - 1) & "()" & vbCrLf
 
         ' The output file is opened, overwriting any existing one, and the Dim line is built
         ' before this Try. Failures there reach the caller unwrapped.
@@ -62,24 +60,23 @@ Module GenRoutines
             cuCompileUnit.Namespaces.Add(nsCodeNamespace)
 
             '   now add the constructor to the class
-            cstrBehaviourHelper.Attributes = CodeDom.MemberAttributes.Public
+            cstrConstructor.Attributes = CodeDom.MemberAttributes.Public
             ' GetConstructor returns Nothing when t has no public parameterless constructor.
             ' Reading .Name then throws, and the type is rejected. The generated "New ...()"
             ' needs that constructor as well.
-            cstrBehaviourHelper.Name = t.GetConstructor(System.Type.EmptyTypes).Name
+            cstrConstructor.Name = t.GetConstructor(System.Type.EmptyTypes).Name
 
-            ctCodeType.Members.Add(cstrBehaviourHelper)
+            ctCodeType.Members.Add(cstrConstructor)
 
 
             Dim Method As MethodInfo
             ' DeclaredOnly limits wrapping to methods declared on t itself; inherited methods
             ' are not forwarded.
             For Each Method In t.GetMethods(BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly Or BindingFlags.InvokeMethod)
-                ' Buffers are reset per method. The test below wraps only methods whose
+                ' The buffer is reset per method. The test below wraps only methods whose
                 ' Attributes, HideBySig aside, equal exactly Public, so any other flag, such as
                 ' SpecialName on property accessors or Virtual, excludes the method.
-                TODOStringMethod = ""
-                TODOStringProperty = ""
+                strMethodBody = ""
 
                 ' Is Function?
                 If (Method.Attributes And Not MethodAttributes.HideBySig) = MethodAttributes.Public Then
@@ -96,11 +93,11 @@ Module GenRoutines
 
                     ' Loop through the parameters and add to the function declaration
                     strFunctionComponent = ""
-                    TODOStringMethod = "Try" & vbCrLf
+                    strMethodBody = "Try" & vbCrLf
                     If MethodReturn = False Then
-                        TODOStringMethod &= StringIndent & ObjectVariableName & "." & Method.Name
+                        strMethodBody &= StringIndent & ObjectVariableName & "." & Method.Name
                     Else
-                        TODOStringMethod &= StringIndent & "localReturn = " & ObjectVariableName & "." & Method.Name
+                        strMethodBody &= StringIndent & "localReturn = " & ObjectVariableName & "." & Method.Name
                     End If
                     NestedParams = False
                     Dim Param As ParameterInfo
@@ -130,7 +127,7 @@ Module GenRoutines
                     statement = Nothing
 
                     '   add the parameters
-                    TODOStringMethod &= strParams
+                    strMethodBody &= strParams
 
                     ' Statements are emitted in the order added: the instance Dim, then
                     ' localReturn, then the Try block. localReturn must be declared outside
@@ -140,25 +137,24 @@ Module GenRoutines
                         proxyPublicMethod.Statements.Add(statement)
                         statement = Nothing
                         If strParams = "" Then
-                            TODOStringMethod &= "()" & vbCrLf & vbCrLf
+                            strMethodBody &= "()" & vbCrLf & vbCrLf
                         Else
-                            TODOStringMethod &= ")" & vbCrLf & vbCrLf
+                            strMethodBody &= ")" & vbCrLf & vbCrLf
                         End If
                     Else
                         If strParams = "" Then
-                            TODOStringMethod &= "()" & vbCrLf & vbCrLf
+                            strMethodBody &= "()" & vbCrLf & vbCrLf
                         Else
-                            TODOStringMethod &= ")" & vbCrLf & vbCrLf
+                            strMethodBody &= ")" & vbCrLf & vbCrLf
                         End If
                     End If
 
-                    TODOStringMethod &= Level1 & "Catch Exc as Exception" & vbCrLf
-                    TODOStringMethod &= Level2 & "Throw New Exception(""Error in "", Exc)" & vbCrLf
-                    TODOStringMethod &= Level1 & "End Try" & vbCrLf & vbCrLf
-                    If MethodReturn Then TODOStringMethod &= Level1 & "Return localReturn" & vbCrLf
-                    TODOStringProperty = TODOStringMethod & vbCrLf
+                    strMethodBody &= Level1 & "Catch Exc as Exception" & vbCrLf
+                    strMethodBody &= Level2 & "Throw New Exception(""Error in "", Exc)" & vbCrLf
+                    strMethodBody &= Level1 & "End Try" & vbCrLf & vbCrLf
+                    If MethodReturn Then strMethodBody &= Level1 & "Return localReturn" & vbCrLf
 
-                    statement = New CodeSnippetStatement(TODOStringProperty)
+                    statement = New CodeSnippetStatement(strMethodBody & vbCrLf)
                     proxyPublicMethod.Statements.Add(statement)
                 End If
             Next
@@ -174,7 +170,7 @@ Module GenRoutines
         Catch ex As Exception
             CodeFileATS.Close()
             ' Only the message is passed on; the form shows it in the status bar.
-            Throw New Exception([ex].Message)
+            Throw New Exception(ex.Message)
         End Try
 
         Return True
