@@ -28,7 +28,7 @@ Partial Class frmMain
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents txtClassesGenerated As System.Windows.Forms.TextBox
     Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
-    Friend WithEvents btnGetAttributes As System.Windows.Forms.ToolBarButton
+    Friend WithEvents btnGenerateProxyClass As System.Windows.Forms.ToolBarButton
     Friend WithEvents ToolBar1 As System.Windows.Forms.ToolBar
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
 
@@ -39,7 +39,7 @@ Partial Class frmMain
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog
         Me.ToolBar1 = New System.Windows.Forms.ToolBar
         Me.btnOpenFile = New System.Windows.Forms.ToolBarButton
-        Me.btnGetAttributes = New System.Windows.Forms.ToolBarButton
+        Me.btnGenerateProxyClass = New System.Windows.Forms.ToolBarButton
         Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
         Me.Label2 = New System.Windows.Forms.Label
         Me.lblFileName = New System.Windows.Forms.Label
@@ -62,7 +62,7 @@ Partial Class frmMain
         '
         'ToolBar1
         '
-        Me.ToolBar1.Buttons.AddRange(New System.Windows.Forms.ToolBarButton() {Me.btnOpenFile, Me.btnGetAttributes})
+        Me.ToolBar1.Buttons.AddRange(New System.Windows.Forms.ToolBarButton() {Me.btnOpenFile, Me.btnGenerateProxyClass})
         Me.ToolBar1.DropDownArrows = True
         Me.ToolBar1.ImageList = Me.ImageList1
         Me.ToolBar1.Name = "ToolBar1"
@@ -74,9 +74,9 @@ Partial Class frmMain
         '
         Me.btnOpenFile.ImageIndex = 0
         '
-        'btnGetAttributes
+        'btnGenerateProxyClass
         '
-        Me.btnGetAttributes.ImageIndex = 1
+        Me.btnGenerateProxyClass.ImageIndex = 1
         '
         'ImageList1
         '

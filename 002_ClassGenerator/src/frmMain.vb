@@ -29,7 +29,7 @@ Public Class frmMain
 #Region " ToolBarClick "
     Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
         ' Index follows the order of Buttons.AddRange: 0 is btnOpenFile, 1 is
-        ' btnGetAttributes. Reordering the buttons changes which action runs.
+        ' btnGenerateProxyClass. Reordering the buttons changes which action runs.
         Select Case (ToolBar1.Buttons.IndexOf(e.Button))
             Case 0
                 OpenFile()
@@ -79,10 +79,10 @@ Public Class frmMain
                 If GenRoutines.GenerateClassCode(t, txtOutputPath.Text) Then StatusBar1.Text = "Class Generation Complete"
             Next
         Catch ex As Exception
-            StatusBar1.Text = "File " & [sFileName] & "error occurred. " & ex.Message
+            StatusBar1.Text = "File " & sFileName & "error occurred. " & ex.Message
         Finally
             ass = Nothing
-            [GC].Collect()
+            GC.Collect()
         End Try
 
 
