@@ -16,10 +16,10 @@ public class Employee {
     public Employee() {
     }
     
-    public Employee(string n, string id, string p) {
-        this.name = n;
+    public Employee(string name, string id, string position) {
+        this.name = name;
         this.id = id;
-        this.position = p;
+        this.position = position;
     }
 }
 
