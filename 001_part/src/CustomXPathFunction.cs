@@ -166,8 +166,7 @@ class CustomContext : System.Xml.Xsl.XsltContext
     public override IXsltContextVariable ResolveVariable(string prefix, string name)
     {
         Console.WriteLine("REsolveVariabel called");
-        CustomXsltVariable var = new CustomXsltVariable();
-        return var;
+        return new CustomXsltVariable();
     }
 
     /// <summary>
@@ -176,8 +175,7 @@ class CustomContext : System.Xml.Xsl.XsltContext
     public override IXsltContextFunction ResolveFunction(string prefix, string name, XPathResultType[] ArgTypes)
     {
         Console.WriteLine("ResolveFunction called");
-        CustomXsltFunction func = new CustomXsltFunction(0, 1, XPathResultType.Number, null, name);
-        return func;
+        return new CustomXsltFunction(0, 1, XPathResultType.Number, null, name);
     }
 
     public override bool Whitespace
